@@ -12,11 +12,6 @@ events {}
 http {
     include /etc/nginx/mime.types;
     access_log off;
-    client_body_temp_path $run/body;
-    fastcgi_temp_path $run/fastcgi;
-    proxy_temp_path $run/proxy;
-    uwsgi_temp_path $run/uwsgi;
-    scgi_temp_path $run/scgi;
     server {
         listen 127.0.0.1:8080;
         root $root/src;

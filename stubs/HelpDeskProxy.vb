@@ -41,11 +41,11 @@ Namespace TrustBank.WsHelpDesk.Proxy
         Public Function GetMultiLoginAccount(ByVal userId As Integer) As DataSet
             Dim data As DataSet = HelpDeskData.Load()
             Dim result As New DataSet()
-            Dim profiles As DataTable = HelpDeskData.Rows(data, "MultiLoginAccount", "UserId = '" & userId & "'", "Profiles")
-            result.Tables.Add(New DataView(profiles).ToTable("Profiles", False, "AccountName", "ParentloginId"))
+            Dim filter As String = "UserId = '" & userId & "'"
+            result.Tables.Add(HelpDeskData.Rows(data, "MultiLoginAccount", filter, "Profiles"))
             Dim defaultProfile As DataTable = result.Tables.Add("DefaultProfile")
             defaultProfile.Columns.Add("ParentloginId")
-            Dim marked() As DataRow = profiles.Select("IsDefault = 'true'")
+            Dim marked() As DataRow = data.Tables("MultiLoginAccount").Select(filter & " AND IsDefault = 'true'")
             defaultProfile.Rows.Add(If(marked.Length > 0, marked(0)("ParentloginId"), 0))
             Return result
         End Function
