@@ -30,8 +30,13 @@ Public Class ProfileSelection
                 Me.Title = uxCompanyName.Text
             End If
             Dim ClntObj As New TrustBank.WsHelpDesk.Proxy.AppGlobalClient
-            lblPoweredBy.Text = ClntObj.GetPoweredBy()
-            ClntObj.Close()
+            Try
+                lblPoweredBy.Text = ClntObj.GetPoweredBy()
+                ClntObj.Close()
+            Catch
+                ClntObj.Abort()
+                Throw
+            End Try
 
             ' Binding happens only on first load. The list keeps appended items, so rebinding on a
             ' postback would add the profiles again and drop the user's pick before
@@ -49,8 +54,13 @@ Public Class ProfileSelection
         Try
             Dim ds As DataSet
             Dim Clnt As New TrustBank.WsHelpDesk.Proxy.AuthenticationClient
-            ds = Clnt.GetMultiLoginAccount(Pelravia.Bank.SessionHelper.User.UserId)
-            Clnt.Close()
+            Try
+                ds = Clnt.GetMultiLoginAccount(Pelravia.Bank.SessionHelper.User.UserId)
+                Clnt.Close()
+            Catch
+                Clnt.Abort()
+                Throw
+            End Try
 
             ' The "Select" item stays at index 0, and bound profiles follow from index 1. Each
             ' bound item takes its text from AccountName and its value from ParentloginId.
@@ -61,9 +71,10 @@ Public Class ProfileSelection
                 uxAccount.DataBind()
 
             End If
-            If ds IsNot Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(1).Rows.Count > 0 Then
-                ' A zero in the first cell of the second table selects index 1, the first bound
-                ' profile. Any other value is matched against the ParentloginId values.
+            If ds IsNot Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 AndAlso ds.Tables(1).Rows.Count > 0 Then
+                ' Once profiles are bound, a zero in the first cell of the second table selects
+                ' index 1, the first bound profile. Any other value is matched against the
+                ' ParentloginId values.
                 If ds.Tables(1).Rows(0)(0) = 0 Then
                     uxAccount.SelectedIndex = 1
                 Else
@@ -87,8 +98,13 @@ Public Class ProfileSelection
             Session("ParentLoginId") = uxhdParentid.Value
 
             Dim Clnt As New TrustBank.WsHelpDesk.Proxy.AuthenticationClient
-            Accountsds = Clnt.GetHdAccountsAndMenus(Pelravia.Bank.SessionHelper.User.UserId, uxhdParentid.Value)
-            Clnt.Close()
+            Try
+                Accountsds = Clnt.GetHdAccountsAndMenus(Pelravia.Bank.SessionHelper.User.UserId, uxhdParentid.Value)
+                Clnt.Close()
+            Catch
+                Clnt.Abort()
+                Throw
+            End Try
             ' The whole dataset is kept in session. Below, tables are picked by the names Host and
             ' MenuDefault, and only their first row is read.
             Session("HelpDesk_AccountList") = Accountsds

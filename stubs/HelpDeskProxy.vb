@@ -30,6 +30,9 @@ Namespace TrustBank.WsHelpDesk.Proxy
 
         Public Sub Close()
         End Sub
+
+        Public Sub Abort()
+        End Sub
     End Class
 
     Public Class AuthenticationClient
@@ -61,6 +64,9 @@ Namespace TrustBank.WsHelpDesk.Proxy
         End Function
 
         Public Sub Close()
+        End Sub
+
+        Public Sub Abort()
         End Sub
     End Class
 End Namespace
