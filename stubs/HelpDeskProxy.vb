@@ -22,11 +22,8 @@ Namespace TrustBank.WsHelpDesk.Proxy
         End Function
     End Module
 
-    Public Class AppGlobalClient
-
-        Public Function GetPoweredBy() As String
-            Return HelpDeskData.Load().Tables("AppGlobal").Rows(0)("PoweredBy")
-        End Function
+    ''' <summary>Close and Abort of the service's client channel, which the stand-ins don't open.</summary>
+    Public MustInherit Class HelpDeskClient
 
         Public Sub Close()
         End Sub
@@ -35,7 +32,16 @@ Namespace TrustBank.WsHelpDesk.Proxy
         End Sub
     End Class
 
+    Public Class AppGlobalClient
+        Inherits HelpDeskClient
+
+        Public Function GetPoweredBy() As String
+            Return HelpDeskData.Load().Tables("AppGlobal").Rows(0)("PoweredBy")
+        End Function
+    End Class
+
     Public Class AuthenticationClient
+        Inherits HelpDeskClient
 
         ''' <summary>
         ''' Table 0: the user's profiles. Table 1: one row whose first cell is the ParentloginId of
@@ -62,11 +68,5 @@ Namespace TrustBank.WsHelpDesk.Proxy
             result.Tables.Add(HelpDeskData.Rows(data, "MenuDefault", "UserId = '" & userId & "' AND ParentloginId = '" & parentLoginId & "'", "MenuDefault"))
             Return result
         End Function
-
-        Public Sub Close()
-        End Sub
-
-        Public Sub Abort()
-        End Sub
     End Class
 End Namespace
