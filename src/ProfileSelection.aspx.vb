@@ -23,7 +23,7 @@ Public Class ProfileSelection
         Try
             'CAPTION
             If Not System.Configuration.ConfigurationManager.AppSettings("CompanyName") Is Nothing Then
-                uxCompanyName.Text = " " & System.Configuration.ConfigurationManager.AppSettings("CompanyName").ToString()
+                uxCompanyName.Text = " " & System.Configuration.ConfigurationManager.AppSettings("CompanyName")
                 Me.Title = uxCompanyName.Text
             Else
                 uxCompanyName.Text = " Internet Banking"
@@ -91,7 +91,7 @@ Public Class ProfileSelection
     End Sub
     Private Sub uxContinue_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxContinue.Click
         Try
-            Dim Accountsds As New DataSet
+            Dim Accountsds As DataSet
             uxhdParentid.Value = uxAccount.SelectedValue
             ' The hidden field and the ParentLoginId session entry both get the id before the
             ' service call, so they stay set even if the call fails.
@@ -121,14 +121,14 @@ Public Class ProfileSelection
                     Session.Add("HelpDesk_AccountId", Accountsds.Tables("Host").Rows(0).Item("HostAccountId"))
                     Session.Add("HostConnectionString", Accountsds.Tables("Host").Rows(0).Item("HostConnectionString"))
                 Else
-                    Response.Redirect("~/Error.aspx?id=" & Server.UrlEncode("Please configure the Host Account ") & "")
+                    Response.Redirect("~/Error.aspx?id=" & Server.UrlEncode("Please configure the Host Account "))
                 End If
 
                 ''AccountTypeCode
                 If Not IsDBNull(Accountsds.Tables("Host").Rows(0).Item("HostAccountTypeCode")) Then
                     Session.Add("HelpDesk_AccountTypeCode", Accountsds.Tables("Host").Rows(0).Item("HostAccountTypeCode"))
                 Else
-                    Response.Redirect("~/Error.aspx?id=" & Server.UrlEncode("Please configure the Host Account Type Code") & "")
+                    Response.Redirect("~/Error.aspx?id=" & Server.UrlEncode("Please configure the Host Account Type Code"))
                 End If
 
 
@@ -138,7 +138,7 @@ Public Class ProfileSelection
                     ' key.
                     Session.Add("HelpDesk_HostAccountId", Accountsds.Tables("Host").Rows(0).Item("HostAccountId"))
                 Else
-                    Response.Redirect("~/Error.aspx?id=" & Server.UrlEncode("Please configure the Host Account ") & "")
+                    Response.Redirect("~/Error.aspx?id=" & Server.UrlEncode("Please configure the Host Account "))
                 End If
 
                 'get Default menu for this user
@@ -146,12 +146,12 @@ Public Class ProfileSelection
                 If Not IsDBNull(Accountsds.Tables("MenuDefault").Rows(0).Item("defaultParentMenuId")) Then
                     Session.Add("HelpDesk_ActiveParentMenuId", Accountsds.Tables("MenuDefault").Rows(0).Item("defaultParentMenuId"))
                 Else
-                    Response.Redirect("~/Error.aspx?id=" & Server.UrlEncode("Please configure the Default Parent Menu") & "")
+                    Response.Redirect("~/Error.aspx?id=" & Server.UrlEncode("Please configure the Default Parent Menu"))
                 End If
                 If Not IsDBNull(Accountsds.Tables("MenuDefault").Rows(0).Item("defaultChildMenuId")) Then
                     Session.Add("HelpDesk_ActiveChildMenuId", Accountsds.Tables("MenuDefault").Rows(0).Item("defaultChildMenuId"))
                 Else
-                    Response.Redirect("~/Error.aspx?id=" & Server.UrlEncode("Please configure the Default Child Menu") & "")
+                    Response.Redirect("~/Error.aspx?id=" & Server.UrlEncode("Please configure the Default Child Menu"))
                 End If
 
                 Pelravia.Bank.SessionHelper.SelectedAccountOrgElementId = Pelravia.Bank.SessionHelper.User.OrgElementId
