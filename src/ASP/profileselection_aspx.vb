@@ -52,7 +52,7 @@ Namespace ASP
         End Property
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control2() As HtmlMeta
+        Private Function __BuildControlCharsetMeta() As HtmlMeta
             Dim charsetMeta As New HtmlMeta()
             ' HtmlMeta has no charset property, so the attribute is set directly.
             CType(charsetMeta, IAttributeAccessor).SetAttribute("charset", "utf-8")
@@ -60,7 +60,7 @@ Namespace ASP
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control3() As HtmlMeta
+        Private Function __BuildControlCompatibleMeta() As HtmlMeta
             Dim compatibleMeta As New HtmlMeta()
             CType(compatibleMeta, IAttributeAccessor).SetAttribute("http-equiv", "X-UA-Compatible")
             compatibleMeta.Content = "IE=edge"
@@ -68,7 +68,7 @@ Namespace ASP
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control4() As HtmlMeta
+        Private Function __BuildControlViewportMeta() As HtmlMeta
             Dim viewportMeta As New HtmlMeta()
             viewportMeta.Name = "viewport"
             viewportMeta.Content = "width=device-width, initial-scale=1"
@@ -76,7 +76,7 @@ Namespace ASP
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control5() As HtmlTitle
+        Private Function __BuildControlTitle() As HtmlTitle
             Dim pageTitle As New HtmlTitle()
             Dim parser As IParserAccessor = pageTitle
             ' Page_Load replaces this text through Me.Title, which works only because Head1 is a
@@ -86,7 +86,7 @@ Namespace ASP
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control6() As HtmlLink
+        Private Function __BuildControlBootstrapLink() As HtmlLink
             Dim bootstrapLink As New HtmlLink()
             bootstrapLink.Href = "css/bootstrap.min.css"
             CType(bootstrapLink, IAttributeAccessor).SetAttribute("rel", "stylesheet")
@@ -94,7 +94,7 @@ Namespace ASP
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control7() As HtmlLink
+        Private Function __BuildControlFontLink() As HtmlLink
             Dim fontLink As New HtmlLink()
             ' The browser fetches this stylesheet from Google Fonts, so the page font depends on
             ' that request succeeding.
@@ -122,23 +122,23 @@ Namespace ASP
             pageHead.ID = "Head1"
             ' Children render in the order they are added, so this sequence is the order of tags
             ' in the head.
-            Dim charsetMeta As HtmlMeta = Me.__BuildControl__control2()
+            Dim charsetMeta As HtmlMeta = Me.__BuildControlCharsetMeta()
             Dim compatibleMeta, viewportMeta As HtmlMeta
             Dim pageTitle As HtmlTitle
             Dim bootstrapLink, fontLink, styleLink As HtmlLink
             Dim parser As IParserAccessor = pageHead
             parser.AddParsedSubObject(charsetMeta)
-            compatibleMeta = Me.__BuildControl__control3()
+            compatibleMeta = Me.__BuildControlCompatibleMeta()
             parser.AddParsedSubObject(compatibleMeta)
-            viewportMeta = Me.__BuildControl__control4()
+            viewportMeta = Me.__BuildControlViewportMeta()
             parser.AddParsedSubObject(viewportMeta)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    <!-- The above 3 meta tags *must* come first in the head; any other head content must come *after* these tags -->" & vbCrLf & vbCrLf & "    "))
-            pageTitle = Me.__BuildControl__control5()
+            pageTitle = Me.__BuildControlTitle()
             parser.AddParsedSubObject(pageTitle)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    <!-- Bootstrap -->" & vbCrLf & "    "))
-            bootstrapLink = Me.__BuildControl__control6()
+            bootstrapLink = Me.__BuildControlBootstrapLink()
             parser.AddParsedSubObject(bootstrapLink)
-            fontLink = Me.__BuildControl__control7()
+            fontLink = Me.__BuildControlFontLink()
             parser.AddParsedSubObject(fontLink)
             styleLink = Me.__BuildControldynamicStyleSheet()
             parser.AddParsedSubObject(styleLink)
@@ -172,7 +172,7 @@ Namespace ASP
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control10() As ListItem
+        Private Function __BuildControlSelectItem() As ListItem
             Dim selectItem As New ListItem()
             ' No Value is set, so the item's value is its text, and leaving it chosen submits
             ' "Select" as the selected value.
@@ -181,8 +181,8 @@ Namespace ASP
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Sub __BuildControl__control9(ByVal __ctrl As ListItemCollection)
-            Dim selectItem As ListItem = Me.__BuildControl__control10()
+        Private Sub __BuildControlAccountItems(ByVal __ctrl As ListItemCollection)
+            Dim selectItem As ListItem = Me.__BuildControlSelectItem()
             __ctrl.Add(selectItem)
         End Sub
 
@@ -196,7 +196,7 @@ Namespace ASP
             ' Keeps "Select" at index 0 ahead of the bound rows, which LoadAccounts relies on when
             ' it sets SelectedIndex to 1.
             accountList.AppendDataBoundItems = True
-            Me.__BuildControl__control9(accountList.Items)
+            Me.__BuildControlAccountItems(accountList.Items)
             Return accountList
         End Function
 
@@ -259,7 +259,7 @@ Namespace ASP
         End Function
 
         <System.Diagnostics.DebuggerNonUserCode()>
-        Private Function __BuildControl__control8() As HtmlForm
+        Private Function __BuildControlForm() As HtmlForm
             ' The server form holds uxAccount, uxContinue and uxhdParentid, so their values post
             ' back together. The logo and labels sit outside it.
             Dim pageForm As New HtmlForm()
@@ -309,7 +309,7 @@ Namespace ASP
             ' This block starts at 670 and runs 577 characters, ending at 1247, where the next
             ' block starts.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(670, 577, True))
-            pageForm = Me.__BuildControl__control8()
+            pageForm = Me.__BuildControlForm()
             parser.AddParsedSubObject(pageForm)
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(1247, 286, True))
             poweredByLabel = Me.__BuildControllblPoweredBy()
